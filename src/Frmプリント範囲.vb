@@ -74,9 +74,10 @@ Public Class Frmプリント範囲
     End Sub
 
     Private Sub Frmプリント範囲_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
-        If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then
+        ' X reports Shift+F1 as F13 on some keymaps.
+        If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F24 Then
             e.Handled = True
-            psbFkey(e.KeyCode - Keys.F1 + 1 + If(e.Shift, 12, 0))
+            psbFkey(e.KeyCode - Keys.F1 + 1 + If(e.Shift And e.KeyCode <= Keys.F12, 12, 0))
         End If
     End Sub
 

@@ -171,6 +171,8 @@ Public Class mFrmH0909YK
         ' Must be read before subXml_画面定義_Read, which splits it on commas into gudtCommandData.
         mstrCommand = Command()                             '引数の取得
         Call subXml_画面定義_Read()
+        ' A broken definition has closed the form, and FormClosed has released the globals.
+        If gobjCommDB Is Nothing Then Exit Sub
 
         ' Stays 0 unless the name lookup below finds a row.
         gintParTenpoFlag = 0
@@ -201,6 +203,7 @@ Public Class mFrmH0909YK
     ''' and the application ends.
     ''' </summary>
     Private Sub FrmH0909YK_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+        If gFrmプリント範囲 Is Nothing Then Exit Sub
 
         AddHandler gFrmプリント範囲.Frmプリント範囲_ShownGo, AddressOf gFrmプリント範囲_ShownGo
         AddHandler gFrmプリント範囲.Frmプリント範囲_Disp_New_Go, AddressOf gFrmプリント範囲_Disp_New_Go
@@ -316,6 +319,7 @@ Public Class mFrmH0909YK
         Call subCommand_処理()
 
         gFrmプリント範囲.ShowDialog()
+        Me.Enabled = True
         Me.Close()
     End Sub
     ''' <summary>
@@ -406,6 +410,8 @@ Public Class mFrmH0909YK
                     End If
                 End With
                 objStreamReader.Close()
+                ' Mono closes no disabled form.
+                Me.Enabled = True
                 Me.Close()
             End Try
 

@@ -12,7 +12,7 @@ Public Class CntFP
     Public mcntFPcolFColor(24) As Color
     Public mcntFPstrMsg As String
     Public mcntFPintPbar(1) As Integer
-    Friend mlblKey(24) As Label
+    Public mlblKey(24) As Label
     Private mlblMsg As New Label With {.Bounds = New Rectangle(4, 4, 560, 20), .ForeColor = Color.Red}
     Private mpbrBar As New ProgressBar With {.Bounds = New Rectangle(570, 4, 210, 18), .Visible = False}
 

@@ -11,7 +11,7 @@ Public Class FrmH0909YK_設定
     Public btn保存 As New Button With {.Text = "保存", .Dock = DockStyle.Right}
     Public btn閉じる As New Button With {.Text = "閉じる", .Dock = DockStyle.Right}
     Private mstrXml画面定義_File As String
-    Private mXml画面定義 As Object
+    Private mXml画面定義 As ValueType
     Private serializer As New XmlSerializer(GetType(mFrmH0909YK.XmlData))
     Private Shift_JIS As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
 

@@ -168,7 +168,7 @@ Public Class Frmプリント範囲
 
     ''' <summary>Keeps _Chk in step and raises Rbn/Chk changed with the box's number.</summary>
     Private Sub subGroup変更(ByVal udt() As ボックス項目Data, ByVal intG As Integer, ByVal intI As Integer, ByVal blnRadio As Boolean, ByVal blnChk As Boolean)
-        Dim objUdt As Object = udt(intG)
+        Dim objUdt As ValueType = udt(intG)
         GetType(ボックス項目Data).GetField("mblnchkNm" & intI & "_Chk").SetValue(objUdt, blnChk)
         udt(intG) = CType(objUdt, ボックス項目Data)
         If blnRadio And Not blnChk Then Exit Sub

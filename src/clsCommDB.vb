@@ -96,6 +96,7 @@ Public Class clsCommDB
 
     ''' <summary>Message intNo1 into mstrMsg_1 and intNo2 into mstrMsg_2; True when intNo1 is found.</summary>
     Public Function FncGET_MSG(ByVal intNo1 As Integer, ByVal intNo2 As Integer) As Boolean
+        FncGET_MSG = False
         mstrMsg_1 = ""
         mstrMsg_2 = ""
         Dim cmd As New OracleCommand("SELECT MSGNO, MSG FROM MSGMST WHERE MSGNO IN (:NO1, :NO2)", mcnnMate)

@@ -46,7 +46,7 @@ Public Class H0909YKTests
     End Sub
 
     ''' <summary>Starts the program as Sub Main does, runs steps once the dialog shows, then F1; True when it showed.</summary>
-    Private Shared Function Run(ByVal steps As Action(Of Frmプリント範囲), ByVal ParamArray answers() As Action(Of Form))
+    Private Shared Function Run(ByVal steps As Action(Of Frmプリント範囲), ByVal ParamArray answers() As Action(Of Form)) As Boolean
         gobjCommDB = New clsCommDB
         gobjTanto = New clsTanto
         gobjSystm = New clsSystm

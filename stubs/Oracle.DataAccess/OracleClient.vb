@@ -1,5 +1,5 @@
 ' Stand-in for the Oracle client (Oracle.DataAccess.Client): only the members the program calls.
-' It hands everything on to Npgsql and a local PostgreSQL; SQL passes through unchanged.
+' It hands everything on to Npgsql 4.1.3.1 and a local PostgreSQL (stubs/pgstart.sh); SQL passes through unchanged.
 Imports Npgsql
 
 Public Class OracleConnection

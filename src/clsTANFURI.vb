@@ -77,19 +77,17 @@ Public Class clsTANFURI
         FncCommand.Parameters.Add("SDATE", gintSDate)
     End Function
 
-    ''' <summary>Writes element 0; on an error rolls mtrnOracle back and returns False.</summary>
+    ''' <summary>Writes element 0 (a statement takes the values it names); on an error rolls mtrnOracle back and returns False.</summary>
     Private Function FncExecute(ByVal strSQL As String) As Boolean
         Dim cmd As OracleCommand = FncCommand(strSQL)
-        If strSQL.Contains(":FKIN") Then
-            cmd.Parameters.Add("FKIN", mdecFKIN(0))
-            cmd.Parameters.Add("FSORI", mdecFSORI(0))
-            cmd.Parameters.Add("SETDATE", mintSETDATE(0))
-            cmd.Parameters.Add("HENDATE", mintHENDATE(0))
-            cmd.Parameters.Add("KOSDATE", mintKOSDATE(0))
-            cmd.Parameters.Add("KOSTIME", mintKOSTIME(0))
-            cmd.Parameters.Add("TNMTNO", mintTNMTNO(0))
-            cmd.Parameters.Add("PGMID", mstrPGMID(0))
-        End If
+        cmd.Parameters.Add("FKIN", mdecFKIN(0))
+        cmd.Parameters.Add("FSORI", mdecFSORI(0))
+        cmd.Parameters.Add("SETDATE", mintSETDATE(0))
+        cmd.Parameters.Add("HENDATE", mintHENDATE(0))
+        cmd.Parameters.Add("KOSDATE", mintKOSDATE(0))
+        cmd.Parameters.Add("KOSTIME", mintKOSTIME(0))
+        cmd.Parameters.Add("TNMTNO", mintTNMTNO(0))
+        cmd.Parameters.Add("PGMID", mstrPGMID(0))
         Try
             cmd.ExecuteNonQuery()
             Return True

@@ -1188,8 +1188,8 @@ Public Class mFrmH0909YK
                     .txt担当者From.SelectAll()
                 Case 9
 
-                    ' Delete mode is set just before writing. F9 is enabled only after a lookup
-                    ' found a record.
+                    ' Delete mode is set just before writing and put back to update (2) after it,
+                    ' so F12 after a No updates. F9 is enabled only after a lookup found a record.
                     gintSyori_Co = 3
 
                     If FncTANFURI_Write_Main() = False Then
@@ -1200,6 +1200,7 @@ Public Class mFrmH0909YK
                         End With
                         gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                     End If
+                    gintSyori_Co = 2
                 Case 12
 
                     ' Uses the mode set by the last lookup: 1 inserts, 2 updates.

@@ -291,10 +291,15 @@ Public Class H0909YKTests
         Run(Sub(dlg)
                 Lookup(dlg, "2", "600", "2026/12/03")
                 dlg.psbFkey(9)
+                dlg.txtレポートFrom.Text = "60"
+                dlg.psbFkey(12)
+                Assert.Equal(60D, CDec(Sql("SELECT FKIN FROM TANFURI WHERE KYAKU = 600")))
+                Lookup(dlg, "2", "600", "2026/12/03")
+                dlg.psbFkey(9)
                 Assert.Null(Sql("SELECT FKIN FROM TANFURI WHERE KYAKU = 600"))
                 Assert.False(KeyOn(dlg, 9))
-            End Sub, Press("Yes"))
-        Assert.StartsWith("（削除処理）", mMessages(0))
+            End Sub, Press("No"), Press("Yes"), Press("Yes"))
+        Assert.Equal({"（削除処理）", "（変更登録）", "（削除処理）"}, mMessages.Select(Function(m) m.Substring(0, 6)))
     End Sub
 
     <Fact>

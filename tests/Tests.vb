@@ -151,7 +151,7 @@ Public Class H0909YKTests
     End Function
 
     <Fact>
-    Public Sub Job1_StartShowsHeaderAndKeys()
+    Public Sub StartShowsHeaderAndKeys()
         If InChild() Then Exit Sub
         File.Delete(DefFile)
         Run(Sub(dlg)
@@ -169,7 +169,7 @@ Public Class H0909YKTests
     End Sub
 
     <Fact>
-    Public Sub Job4_LookupFindsRowOrNoneOrSkips()
+    Public Sub LookupFindsRowOrNoneOrSkips()
         If InChild() Then Exit Sub
         File.Delete(DefFile)
         Sql("DELETE FROM TANFURI WHERE KYAKU = 400")
@@ -192,7 +192,7 @@ Public Class H0909YKTests
 
     ''' <summary>The child shows the message and ends the program, and with it itself, at End.</summary>
     <Fact>
-    Public Sub Job1_BrokenIniOrNoDatabaseEndsWithMessage()
+    Public Sub BrokenIniOrNoDatabaseEndsWithMessage()
         If Environment.GetEnvironmentVariable("H0909YK_TEST") IsNot Nothing Then
             Run(Nothing, Press("OK"))
             Exit Sub
@@ -209,7 +209,7 @@ Public Class H0909YKTests
     End Sub
 
     <Fact>
-    Public Sub Job2_DefaultWrittenAndEditedFileUsed()
+    Public Sub DefaultWrittenAndEditedFileUsed()
         If InChild() Then Exit Sub
         File.Delete(DefFile)
         Run(Nothing)
@@ -224,7 +224,7 @@ Public Class H0909YKTests
     End Sub
 
     <Fact>
-    Public Sub Job2_BrokenDefinitionShowsMessage90AndEnds()
+    Public Sub BrokenDefinitionShowsMessage90AndEnds()
         If InChild() Then Exit Sub
         File.WriteAllText(DefFile, "<?xml version=""1.0"" encoding=""shift_jis""?><XmlData><Xml名称>x</Xml名称></XmlData>", SJIS)
         Assert.False(Run(Nothing, Press("OK")))
@@ -234,7 +234,7 @@ Public Class H0909YKTests
 
     ''' <summary>Runs in two children, with the command lines "3" and "x".</summary>
     <Fact>
-    Public Sub Job3_CommandLinePresetsRadioGroup2()
+    Public Sub CommandLinePresetsRadioGroup2()
         If InChild("3") AndAlso InChild("x") Then Exit Sub
         File.Delete(DefFile)
         Run(Nothing)
@@ -249,7 +249,7 @@ Public Class H0909YKTests
     End Sub
 
     <Fact>
-    Public Sub Job5_ExecuteInsertsUpdatesOrFailsWithMessage20()
+    Public Sub ExecuteInsertsUpdatesOrFailsWithMessage20()
         If InChild() Then Exit Sub
         File.Delete(DefFile)
         Sql("DELETE FROM TANFURI WHERE KYAKU IN (500, 501)")
@@ -283,7 +283,7 @@ Public Class H0909YKTests
     End Sub
 
     <Fact>
-    Public Sub Job6_DeleteRemovesRow()
+    Public Sub DeleteRemovesRow()
         If InChild() Then Exit Sub
         File.Delete(DefFile)
         Sql("DELETE FROM TANFURI WHERE KYAKU = 600")
@@ -303,7 +303,7 @@ Public Class H0909YKTests
     End Sub
 
     <Fact>
-    Public Sub Job7_CancelUnlocksKeys()
+    Public Sub CancelUnlocksKeys()
         If InChild() Then Exit Sub
         File.Delete(DefFile)
         Run(Sub(dlg)
@@ -317,7 +317,7 @@ Public Class H0909YKTests
     End Sub
 
     <Fact>
-    Public Sub Job8_EndClosesAndSavesRep()
+    Public Sub EndClosesAndSavesRep()
         If InChild() Then Exit Sub
         File.Delete(DefFile)
         File.WriteAllText(IniFile, File.ReadAllText(IniFile, SJIS).Replace("<Xml担当者>0000", "<Xml担当者>").Replace("<Xml担当者>", "<Xml担当者>0000"), SJIS)
@@ -332,7 +332,7 @@ Public Class H0909YKTests
     End Sub
 
     <Fact>
-    Public Sub Job9_SignInChangesRepUnknownCodeDoesNot()
+    Public Sub SignInChangesRepUnknownCodeDoesNot()
         If InChild() Then Exit Sub
         File.Delete(DefFile)
         Run(Sub(dlg)
@@ -348,7 +348,7 @@ Public Class H0909YKTests
     End Sub
 
     <Fact>
-    Public Sub Job10_SettingsSavedAndUsedAtNextStart()
+    Public Sub SettingsSavedAndUsedAtNextStart()
         If InChild() Then Exit Sub
         File.Delete(DefFile)
         Run(Sub(dlg) dlg.psbFkey(17),

@@ -202,7 +202,7 @@ Public Class mFrmH0909YK
     ''' function keys. It then shows the dialog modally; when the dialog closes, this form closes
     ''' and the application ends.
     ''' </summary>
-    Private Sub FrmH0909YK_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub mFrmH0909YK_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         If gFrmプリント範囲 Is Nothing Then Exit Sub
 
         AddHandler gFrmプリント範囲.Frmプリント範囲_ShownGo, AddressOf gFrmプリント範囲_ShownGo

@@ -334,14 +334,14 @@ Public Class mFrmH0909YK
                 ' In Visual Basic a string compares equal to Nothing both when it is Nothing and
                 ' when it is empty. With no command-line arguments, Command() returns "", so this
                 ' slot holds "" and option 6 is chosen.
-                If gudtCommandData(1).mstrConnand = Nothing Then
+                If gudtCommandData(1).mstrCommand = Nothing Then
                     .mblnchkNm6_Chk = True
-                ElseIf IsNumeric(gudtCommandData(1).mstrConnand) = False Then
+                ElseIf IsNumeric(gudtCommandData(1).mstrCommand) = False Then
                     .mblnchkNm6_Chk = True
-                ElseIf CInt(gudtCommandData(1).mstrConnand) = Nothing Then
+                ElseIf CInt(gudtCommandData(1).mstrCommand) = Nothing Then
                     .mblnchkNm6_Chk = True
                 Else
-                    Select Case CInt(gudtCommandData(1).mstrConnand)
+                    Select Case CInt(gudtCommandData(1).mstrCommand)
                         Case 1
                             .mblnchkNm1_Chk = True
                         Case 2
@@ -811,15 +811,15 @@ Public Class mFrmH0909YK
         For i = 0 To strData.GetUpperBound(0)
             Select Case i
                 Case 0
-                    gudtCommandData(1).mstrConnand = strData(0)
+                    gudtCommandData(1).mstrCommand = strData(0)
                 Case 1
-                    gudtCommandData(2).mstrConnand = strData(1)
+                    gudtCommandData(2).mstrCommand = strData(1)
                 Case 2
-                    gudtCommandData(3).mstrConnand = strData(2)
+                    gudtCommandData(3).mstrCommand = strData(2)
                 Case 3
-                    gudtCommandData(4).mstrConnand = strData(3)
+                    gudtCommandData(4).mstrCommand = strData(3)
                 Case 4
-                    gudtCommandData(5).mstrConnand = strData(4)
+                    gudtCommandData(5).mstrCommand = strData(4)
             End Select
         Next
 

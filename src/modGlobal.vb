@@ -109,7 +109,7 @@ Public Module modGlobal
     End Structure
 
     Public Structure CommandData
-        Dim mstrConnand As String
+        Dim mstrCommand As String
     End Structure
 
 End Module

@@ -773,7 +773,7 @@ Public Class mFrmH0909YK
             .mintOrder = CInt(strData(9))                               'Order         intI
             .mintNoteFlag = CInt(strData(10))                              'NoteFlag      intI
             ' Name and NoteContents keep their padding spaces; only InitTo on item 16 is trimmed.
-            .mstrNoteContents = CStr(strData(11))                        'NoteContents  strContents
+            .mstrNoteContents = strData(11)                        'NoteContents  strContents
             ' ToTxtFlag is read only for items with Flag = 1; every other item gets 0 whatever the
             ' file says.
             If .mintFlag = 1 Then
@@ -871,8 +871,6 @@ Public Class mFrmH0909YK
     ''' removed, so "yyyy/MM/dd" becomes an eight-digit yyyyMMdd integer.
     ''' </summary>
     Private Sub SubZanDaka_Get()
-
-        Dim bln売上データ As Boolean = False
 
         ' 0 means no lookup has happened. The lookup sets 2 when a record exists (update) and 1
         ' when none does (insert), and FncTANFURI_Write_Main branches on this.
@@ -1011,9 +1009,6 @@ Public Class mFrmH0909YK
 
     Sub gFrmプリント範囲_TxtIn(ByVal e As Integer)
 
-        Dim mstrBkCancel As Integer
-
-        mstrBkCancel = e
     End Sub
 
     Sub gFrmプリント範囲_ShownGo()
@@ -1032,13 +1027,6 @@ Public Class mFrmH0909YK
     End Sub
 
     Sub gFrmプリント範囲_TxtChg(ByVal e As Integer)
-
-        Dim mintBakTxtChg_Index As Integer
-
-        With gFrmプリント範囲
-            mintBakTxtChg_Index = e
-
-        End With
 
     End Sub
 
@@ -1215,7 +1203,6 @@ Public Class mFrmH0909YK
             End Select
 
         End With
-        e = 0
     End Sub
 
     ''' <summary>
